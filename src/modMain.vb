@@ -48,4 +48,23 @@ Module modMain
     Public clsCN As New clsConn.clsConn.clsConnSQL
     Public clsAccCN As New clsConn.clsConn.clsConnAccess
 
+    ''' <summary>
+    ''' Holds four paths, indexes 0 through 3.
+    ''' </summary>
+    Public Pic(3) As String
+
+    Public Function GetSysPath() As String
+        Dim st As String
+
+        st = Application.StartupPath
+
+        ' Appends a backslash only when missing, so callers can join file names onto the result
+        ' directly.
+        If Mid(st, Len(st), 1) <> "\" Then
+            st = st & "\"
+        End If
+
+        GetSysPath = st
+    End Function
+
 End Module
