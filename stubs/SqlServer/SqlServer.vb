@@ -164,7 +164,8 @@ Public Module SqlServer
                     w.Write(CByte(&H81))
                     w.Write(CUShort(r.FieldCount))
                     For c As Integer = 0 To r.FieldCount - 1
-                        isInt(c) = rows.TrueForAll(Function(v) TypeOf v(c) Is Long OrElse TypeOf v(c) Is DBNull)
+                        Dim col As Integer = c
+                        isInt(c) = rows.TrueForAll(Function(v) TypeOf v(col) Is Long OrElse TypeOf v(col) Is DBNull)
                         w.Write(0UI)
                         w.Write(CUShort(1))
                         If isInt(c) Then
