@@ -20,7 +20,7 @@ Public Class frmGongJu
         Dim DR As SqlClient.SqlDataReader
 
         ' Takes the first period whose bflag is 0. Every later query filters on this label's text.
-        SqlStr = "SELECT TOP 1 iperiod FROM gl_mend WHERE bflag=0"
+        SqlStr = "SELECT TOP 1 iperiod FROM gl_mend WHERE bflag=0 ORDER BY iperiod"
         CN = clsCN.ConnSQL
         DR = clsCN.GetDR(SqlStr, CN)
         If DR.Read Then
@@ -112,6 +112,7 @@ Public Class frmGongJu
                     lbMsg.Text = "凭证号为" & PzhValue & "的凭证不存在。不能插入。"
 
                     DR.Close()
+                    CN.Close()
                     GoTo ExitF
 
                 End If
@@ -135,6 +136,7 @@ Public Class frmGongJu
 
                         If MsgBox("凭证号为" & PzhValue & "的凭证前已经有空号，是否再继续插入？", MsgBoxStyle.OKCancel Or MsgBoxStyle.Question, "提示") = MsgBoxResult.Cancel Then
                             DR.Close()
+                            CN.Close()
                             Exit Sub
                         End If
                     End If

@@ -95,6 +95,8 @@ Public Class Tests
         Dim g As frmGongJu = ShowGongJu()
         Eq("记 收 付", String.Join(" ", g.cbLeiBie.Items.Cast(Of String)()))
         Eq("3", g.lbQiJian.Text)
+        Sql("DELETE FROM gl_mend WHERE iperiod = 3; INSERT INTO gl_mend VALUES (3, 0)")
+        Eq("3", ShowGongJu().lbQiJian.Text)
     End Sub
 
     Public Shared Sub ChoosingTypeShowsItsText()
