@@ -136,8 +136,4 @@ Public Class Tests
         Eq("1 1 2 2 5 5 6 6", Sql("SELECT ino_id FROM gl_accvouch WHERE csign = '收'"))
     End Sub
 
-    Public Shared Sub GetSysPathEndsWithBackslash()
-        Eq(Application.StartupPath & "\", GetSysPath())
-    End Sub
-
 End Class

@@ -28,7 +28,7 @@ Public Class OleDbConnection
     End Sub
 
     Public Sub Close()
-        If Conn IsNot Nothing Then Conn.Close()
+        Conn.Close()
     End Sub
 
 End Class
