@@ -12,7 +12,7 @@ Public Class frmGongJu
 
     Dim CN As New SqlClient.SqlConnection
 
-    Private Sub frmPingZHeng_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmGongJu_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '添加凭证类别到 ComboBox中
         AddCombo(cbLeiBie, "Dsign")
 
