@@ -9,10 +9,10 @@ Public Class frmMain
         '在 InitializeComponent() 调用之后添加任何初始化
 
         '注册平台注册信息
-        Dim frmTmp As New clsGongJu.clsGongJu
+        Dim clsTmp As New clsGongJu.clsGongJu
         ' Negative codes show as errors and 1 to 3 as success. Any other value leaves lbMsg as it
         ' was. This runs before Load, which may overwrite the message.
-        Select Case frmTmp.PingTaiZHuCe(Application.ExecutablePath, "MIREDEX006", ZHUCEKEY)
+        Select Case clsTmp.PingTaiZHuCe(Application.ExecutablePath, "MIREDEX006", ZHUCEKEY)
             Case -1
                 lbMsg.ForeColor = ErrColor
                 lbMsg.Text = "工具注册文件不存在，不能够完成注册。"
@@ -74,16 +74,16 @@ Public Class frmMain
             txtZHangTao.Focus()
             Exit Sub
         End If
-        Dim frmTmp As New clsGongJu.clsGongJu
+        Dim clsTmp As New clsGongJu.clsGongJu
         clsCN.DBServer = txtServer.Text
         clsCN.DBUser = txtUser.Text
         clsCN.DBPass = txtPass.Text
-        ' An empty name means the account set and year were rejected, and frmTmp.ErrMsg holds the
+        ' An empty name means the account set and year were rejected, and clsTmp.ErrMsg holds the
         ' reason.
-        clsCN.DBName = frmTmp.GetTongDBName(False, ZHangTaoHao, NianDu)
+        clsCN.DBName = clsTmp.GetTongDBName(False, ZHangTaoHao, NianDu)
         If clsCN.DBName = "" Then
             lbMsg.ForeColor = ErrColor
-            lbMsg.Text = "录入的帐套号或会计年度错误。" & frmTmp.ErrMsg
+            lbMsg.Text = "录入的帐套号或会计年度错误。" & clsTmp.ErrMsg
             txtZHangTao.Focus()
             Exit Sub
         End If
