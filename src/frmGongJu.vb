@@ -10,7 +10,7 @@ Public Class frmGongJu
 
     End Sub
 
-    Dim CN As New SqlClient.SqlConnection
+    Dim CN As SqlClient.SqlConnection
 
     Private Sub frmGongJu_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '添加凭证类别到 ComboBox中

@@ -87,9 +87,8 @@ Public Class frmMain
             txtZHangTao.Focus()
             Exit Sub
         End If
-        Dim connTmp As New SqlClient.SqlConnection
-        ' The new connection is replaced by the result here. Nothing means it could not connect.
-        ' Otherwise it is only a test and is closed at once.
+        Dim connTmp As SqlClient.SqlConnection
+        ' Nothing means it could not connect. Otherwise it is only a test and is closed at once.
         connTmp = clsCN.ConnSQL()
         If Not connTmp Is Nothing Then
             connTmp.Close()
@@ -99,7 +98,7 @@ Public Class frmMain
             txtZHangTao.Focus()
             Exit Sub
         End If
-        Dim connAccTmp As New OleDb.OleDbConnection
+        Dim connAccTmp As OleDb.OleDbConnection
         clsAccCN.DBName = SysDBName
         clsAccCN.DBPass = SysDBPass
         connAccTmp = clsAccCN.AccessLink()
@@ -128,7 +127,7 @@ Public Class frmMain
         MyName = Mid(MyName, MyName.LastIndexOf("\") + 2)
         Me.Text = MyName
 
-        Dim connTmp As New OleDb.OleDbConnection
+        Dim connTmp As OleDb.OleDbConnection
         Dim drTmp As OleDb.OleDbDataReader
         Dim strTmpSQL As String
         Dim strTmp As String = Application.ExecutablePath

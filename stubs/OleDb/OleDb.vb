@@ -8,9 +8,6 @@ Public Class OleDbConnection
 
     Friend Conn As SqliteConnection
 
-    Public Sub New()
-    End Sub
-
     ''' <summary>
     ''' Takes the file from "Data Source=" of a Jet connection string.
     ''' </summary>
