@@ -85,7 +85,7 @@ Public Module SqlServer
     End Function
 
     ''' <summary>
-    ''' Sends a tabular result in packets of at most 4096 bytes.
+    ''' Sends one reply message in packets of at most 4096 bytes.
     ''' </summary>
     Private Sub Send(ByVal s As Stream, ByVal data() As Byte)
         Dim pos As Integer = 0
